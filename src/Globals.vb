@@ -1,10 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports System.Text
 Module Globals
-	Public Declare Function GetPrivateProfileString Lib "kernel32" Alias _
-	"GetPrivateProfileStringA" (ByVal lpApplicationName As String, ByVal _
-	lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As _
-	StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
 
 	Public Function GetSetting(ByVal appname As String, ByVal keyname As String, _
    ByVal defval As String, ByVal filename As String) As String
