@@ -20,10 +20,9 @@ Public Module Kernel32
 			Dim parser As New FileIniDataParser()
 			parser.Parser.Configuration.CaseInsensitive = True
 			Dim section = parser.ReadFile(lpFileName).Sections(lpApplicationName)
-			If section Is Nothing Then
-			ElseIf lpKeyName Is Nothing Then
+			If section IsNot Nothing AndAlso lpKeyName Is Nothing Then
 				result = String.Join(ChrW(0), section.Select(Function(key) key.KeyName))
-			ElseIf section.ContainsKey(lpKeyName) Then
+			ElseIf section IsNot Nothing AndAlso section.ContainsKey(lpKeyName) Then
 				result = section(lpKeyName)
 			End If
 		End If
