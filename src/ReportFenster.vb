@@ -49,7 +49,8 @@ Public Class ReportFenster
 			End If
 			i = i + 1
 		Next
-		' The added NUL ends the last key name, so the loop below also picks it up.
+		' The added NUL ends the last key name, so the loop below also picks it up; an empty name,
+		' as with no formula keys, ends the loop.
 		Formulas = GetSetting("formula", Nothing, "", _iniFile) & Chr(0)
 		pos = 0
 		Dim varName As String
@@ -58,7 +59,7 @@ Public Class ReportFenster
 
 		Do
 			pos = InStr(Formulas, Chr(0))
-			If pos = 0 Then Exit Do
+			If pos <= 1 Then Exit Do
 			varName = Strings.Left(Formulas, pos - 1).Trim()
 			Formulas = Mid(Formulas, pos + 1)
 			varValue = GetSetting("formula", varName, "", _iniFile).Trim()
@@ -82,7 +83,7 @@ Public Class ReportFenster
 					title = varValue
 					Me.Text = varValue
 				End If
-				varValue = "'" & varValue & "'"
+				varValue = "'" & Replace(varValue, "'", "''") & "'"
 				_report.DataDefinition.FormulaFields(varName).Text = varValue
 			End If
 
@@ -94,6 +95,11 @@ Public Class ReportFenster
 			_report.PrintToPrinter(1, True, 1, 999)
 		End If
 		MainForm.AddLogLine(sAction & " " & title & " " & ReportName)
+	End Sub
+
+	Private Sub ReportFenster_FormClosed(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+		_report.Close()
+		_report.Dispose()
 	End Sub
 
 

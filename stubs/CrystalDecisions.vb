@@ -37,6 +37,8 @@ End Namespace
 Namespace CrystalDecisions.CrystalReports.Engine
 
 	Public Class ReportDocument
+		Inherits System.ComponentModel.Component
+
 		Public ReadOnly Property FileName As String = ""
 		Public ReadOnly Property Database As New Database()
 		Public ReadOnly Property DataDefinition As New DataDefinition()
@@ -47,6 +49,13 @@ Namespace CrystalDecisions.CrystalReports.Engine
 				If line.Trim() <> "" Then Database.Tables.Add(New Table(line.Trim()))
 			Next
 			_FileName = filename
+		End Sub
+
+		''' <summary>Unloads the report: its file name, tables and formula fields are let go.</summary>
+		Public Sub Close()
+			_FileName = ""
+			Database.Tables.Clear()
+			DataDefinition.FormulaFields.Clear()
 		End Sub
 
 		Public Sub PrintToPrinter(ByVal nCopies As Integer, ByVal collated As Boolean, ByVal startPageN As Integer, ByVal endPageN As Integer)

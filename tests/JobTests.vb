@@ -15,7 +15,7 @@ Public Class JobTests
 		Dim ini = Path.Combine(_dir, name)
 		File.WriteAllLines(Path.ChangeExtension(ini, ".rpt"), {"Kunden", "Rechnungen", "Praxis"})
 		File.WriteAllLines(ini, {"[Report]", $"report={Path.ChangeExtension(ini, ".rpt")}", "DB1=srv1", "db2 = srv2",
-			$"action={action}", "[formula]", "Title=Monthly", "count=42", "neg=-5"})
+			$"action={action}", "[formula]", "Title=Monthly", "count=42", "neg=-5", "name=O'Brien"})
 		Return ini
 	End Function
 
@@ -56,9 +56,21 @@ Public Class JobTests
 			"Table Praxis: server , integrated security False",
 			"Formula Title: 'Monthly'",
 			"Formula count: 42",
-			"Formula neg: '-5'"}), window.ReportAnsicht.Text)
+			"Formula neg: '-5'",
+			"Formula name: 'O''Brien'"}), window.ReportAnsicht.Text)
 		Assert.EndsWith($"preview Monthly {_dir}/job.rpt" & vbCrLf, Global.at.avalon.nReport.My.MyProject.Forms.MainForm.TextLog.Text)
 		Assert.Equal("", printed)
+
+		' Closing the window closes its report.
+		Dim report = CType(window.ReportAnsicht.ReportSource, CrystalDecisions.CrystalReports.Engine.ReportDocument)
+		window.Close()
+		Assert.Empty(report.Database.Tables)
+
+		' An empty formula section sets no formula.
+		Dim bare = WriteJob("bare.ini", "preview")
+		File.WriteAllLines(bare, File.ReadAllLines(bare).Take(6))
+		RunJob(bare)
+		Assert.DoesNotContain("Formula", Application.OpenForms.OfType(Of ReportFenster)().Last().ReportAnsicht.Text)
 	End Sub
 
 	<Fact>
