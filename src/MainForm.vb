@@ -23,6 +23,6 @@ Public Class MainForm
 
 	Public Sub AddLogLine(msg As String)
 		TextLog.AppendText(msg)
-		TextLog.AppendText(Chr(13) + Chr(10))
+		TextLog.AppendText(vbCrLf)
 	End Sub
 End Class
