@@ -51,14 +51,14 @@ Public Class ReportFenster
 		Next
 		' The added NUL ends the last key name, so the loop below also picks it up; an empty name,
 		' as with no formula keys, ends the loop.
-		Formulas = GetSetting("formula", Nothing, "", _iniFile) & Chr(0)
+		Formulas = GetSetting("formula", Nothing, "", _iniFile) & vbNullChar
 		pos = 0
 		Dim varName As String
 		Dim varValue As String
 		Dim intValue As Boolean
 
 		Do
-			pos = InStr(Formulas, Chr(0))
+			pos = InStr(Formulas, vbNullChar)
 			If pos <= 1 Then Exit Do
 			varName = Strings.Left(Formulas, pos - 1).Trim()
 			Formulas = Mid(Formulas, pos + 1)

@@ -21,14 +21,14 @@ Public Module Kernel32
 			parser.Parser.Configuration.CaseInsensitive = True
 			Dim section = parser.ReadFile(lpFileName).Sections(lpApplicationName)
 			If section IsNot Nothing AndAlso lpKeyName Is Nothing Then
-				result = String.Join(ChrW(0), section.Select(Function(key) key.KeyName))
+				result = String.Join(vbNullChar, section.Select(Function(key) key.KeyName))
 			ElseIf section IsNot Nothing AndAlso section.ContainsKey(lpKeyName) Then
 				result = section(lpKeyName)
 			End If
 		End If
 		result = Left(result, nSize - 1)
 		lpReturnedString.Length = 0
-		lpReturnedString.Append(result).Append(ChrW(0))
+		lpReturnedString.Append(result).Append(vbNullChar)
 		Return result.Length
 	End Function
 
